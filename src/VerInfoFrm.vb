@@ -1,0 +1,15 @@
+Partial Public Class VerInfoFrm
+
+    Public Sub New()
+        MyBase.New()
+
+        'この呼び出しは Windows フォーム デザイナで必要です。
+        InitializeComponent()
+
+    End Sub
+
+    Private Sub UrlLnk_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles UrlLnk.LinkClicked
+        ' The shell opens the link label's own text, so editing UrlLnk.Text changes the target.
+        System.Diagnostics.Process.Start(UrlLnk.Text)
+    End Sub
+End Class
