@@ -17,7 +17,7 @@ Public Class Form1
     ''' STAThread is required for the drag-and-drop and common dialogs this form uses.
     ''' </summary>
     <System.STAThread()> Public Shared Sub Main()
-        System.Windows.Forms.Application.Run(New Form1)
+        System.Windows.Forms.Application.Run(New HCPEditorMainFrm)
     End Sub
 
 #Region "Form1の変数"

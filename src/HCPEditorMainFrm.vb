@@ -749,13 +749,13 @@ Public Class HCPEditorMainFrm
 
                     selhcp = CType(selectNode.Tag, HCPObjClass)
 
-                    ' The return flag is set on the drop target and cleared on the old parent.
+                    ' The return flag moves from the old parent to the node that now holds the copy.
                     If selhcp.Type = HCPObjClass.HCPType.SubReturn Then
-                        parenthcp = CType(targetNode.Tag, HCPObjClass)
+                        parenthcp = CType(addedNode.Tag, HCPObjClass)
                         parentOrgHcp = CType(selectNodeParent.Tag, HCPObjClass)
 
-                        parenthcp.HasReturn = True
                         parentOrgHcp.HasReturn = False
+                        parenthcp.HasReturn = True
                     ElseIf selhcp.Type = HCPObjClass.HCPType.Jump Then
                         ' addedNode is the node that now holds the copy in both drop modes, so the
                         ' jump flag moves to it.
@@ -2037,8 +2037,6 @@ Public Class HCPEditorMainFrm
             temphcpobj = CType(selectNode.Tag, HCPObjClass)
             If temphcpobj IsNot Nothing Then
 
-                temphcpobj.Type = hcptype
-
                 Select Case hcptype
 
                     Case HCPObjClass.HCPType.Manage
@@ -2093,6 +2091,7 @@ Public Class HCPEditorMainFrm
                     Case Else
 
                 End Select
+                temphcpobj.Type = hcptype
             Else
                 selectNode.Tag = New HCPObjClass(Me.ListTree.SelectedNode.Text, _
                                              HCPObjClass.HCPType.Manage)

@@ -35,6 +35,8 @@ Partial Class HcpPageSetupDialog
     Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
     Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
     Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents PrintZoomUpDown As System.Windows.Forms.NumericUpDown
 
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
@@ -61,6 +63,8 @@ Partial Class HcpPageSetupDialog
         Me.PrinterSettingBtn = New System.Windows.Forms.Button
         Me.PrinterListCmb = New System.Windows.Forms.ComboBox
         Me.Label7 = New System.Windows.Forms.Label
+        Me.Label8 = New System.Windows.Forms.Label
+        Me.PrintZoomUpDown = New System.Windows.Forms.NumericUpDown
         Me.GroupBox1.SuspendLayout()
         Me.GroupBox2.SuspendLayout()
         Me.GroupBox3.SuspendLayout()
@@ -68,6 +72,7 @@ Partial Class HcpPageSetupDialog
         CType(Me.TopMarginNum, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.RightMarginNum, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.BottomMarginNum, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.PrintZoomUpDown, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
         'PaperViewPic
@@ -242,7 +247,7 @@ Partial Class HcpPageSetupDialog
         'Button1
         '
         Me.Button1.DialogResult = System.Windows.Forms.DialogResult.OK
-        Me.Button1.Location = New System.Drawing.Point(72, 408)
+        Me.Button1.Location = New System.Drawing.Point(72, 440)
         Me.Button1.Name = "Button1"
         Me.Button1.Size = New System.Drawing.Size(80, 23)
         Me.Button1.TabIndex = 3
@@ -251,7 +256,7 @@ Partial Class HcpPageSetupDialog
         'Button2
         '
         Me.Button2.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.Button2.Location = New System.Drawing.Point(168, 408)
+        Me.Button2.Location = New System.Drawing.Point(168, 440)
         Me.Button2.Name = "Button2"
         Me.Button2.Size = New System.Drawing.Size(80, 23)
         Me.Button2.TabIndex = 4
@@ -260,7 +265,7 @@ Partial Class HcpPageSetupDialog
         'PrinterSettingBtn
         '
         Me.PrinterSettingBtn.Enabled = False
-        Me.PrinterSettingBtn.Location = New System.Drawing.Point(264, 408)
+        Me.PrinterSettingBtn.Location = New System.Drawing.Point(264, 440)
         Me.PrinterSettingBtn.Name = "PrinterSettingBtn"
         Me.PrinterSettingBtn.Size = New System.Drawing.Size(112, 23)
         Me.PrinterSettingBtn.TabIndex = 5
@@ -284,12 +289,32 @@ Partial Class HcpPageSetupDialog
         Me.Label7.Text = "プリンタ(&N):"
         Me.Label7.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
+        'Label8
+        '
+        Me.Label8.Location = New System.Drawing.Point(8, 410)
+        Me.Label8.Name = "Label8"
+        Me.Label8.Size = New System.Drawing.Size(88, 16)
+        Me.Label8.TabIndex = 8
+        Me.Label8.Text = "印刷倍率(&M):"
+        Me.Label8.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'PrintZoomUpDown
+        '
+        Me.PrintZoomUpDown.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.PrintZoomUpDown.Location = New System.Drawing.Point(104, 408)
+        Me.PrintZoomUpDown.Maximum = New Decimal(New Integer() {10, 0, 0, 0})
+        Me.PrintZoomUpDown.Minimum = New Decimal(New Integer() {1, 0, 0, 0})
+        Me.PrintZoomUpDown.Name = "PrintZoomUpDown"
+        Me.PrintZoomUpDown.Size = New System.Drawing.Size(72, 19)
+        Me.PrintZoomUpDown.TabIndex = 9
+        Me.PrintZoomUpDown.Value = New Decimal(New Integer() {1, 0, 0, 0})
+        '
         'HcpPageSetupDialog
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 12)
         Me.AutoScroll = True
-        Me.ClientSize = New System.Drawing.Size(384, 447)
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label7, Me.PrinterListCmb, Me.Button1, Me.GroupBox3, Me.GroupBox2, Me.GroupBox1, Me.PaperViewPic, Me.Button2, Me.PrinterSettingBtn})
+        Me.ClientSize = New System.Drawing.Size(384, 479)
+        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label8, Me.PrintZoomUpDown, Me.Label7, Me.PrinterListCmb, Me.Button1, Me.GroupBox3, Me.GroupBox2, Me.GroupBox1, Me.PaperViewPic, Me.Button2, Me.PrinterSettingBtn})
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
         Me.MinimizeBox = False
@@ -303,6 +328,7 @@ Partial Class HcpPageSetupDialog
         CType(Me.TopMarginNum, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.RightMarginNum, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.BottomMarginNum, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.PrintZoomUpDown, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
 
     End Sub
