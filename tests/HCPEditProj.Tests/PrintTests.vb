@@ -13,7 +13,7 @@ Public Class PrintTests
             Sub()
                 Dim frm = Ui.NewMain()
                 frm.DrawHCP.PerformClick()
-                Dim folder = Directory.CreateDirectory(Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF"))
+                Dim folder = Directory.CreateDirectory(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF"))
                 Dim start = DateTime.Now.AddSeconds(-1)
                 Ui.Answer(AddressOf Accept)
                 frm.MenuPrint.PerformClick()
@@ -112,15 +112,7 @@ Public Class PrintTests
                 frm.DrawHCP.PerformClick()
                 Dim printed = 0
                 AddHandler frm.PrintDoc.PrintPage, Sub(s, e) printed += 1
-                Ui.Answer(
-                    Sub(f)
-                        Dim later As New Timer With {.Interval = 1000}
-                        AddHandler later.Tick, Sub()
-                                                   later.Stop()
-                                                   f.Close()
-                                               End Sub
-                        later.Start()
-                    End Sub)
+                Ui.AnswerLater(Sub(f) f.Close())
                 frm.MenuPrintPrev.PerformClick()
                 Assert.Equal(1, printed)
                 Assert.Equal(1, Ui.Shown.Count)

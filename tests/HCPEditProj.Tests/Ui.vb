@@ -74,15 +74,23 @@ Friend Module Ui
     ''' </summary>
     Public Sub AnswerFile(dialog As FileDialog, path As String)
         dialog.InitialDirectory = IO.Path.GetDirectoryName(path)
+        AnswerLater(
+            Sub(f)
+                Dim flags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+                CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dialog), ComboBox).Text = path
+                CType(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dialog), Button).PerformClick()
+            End Sub)
+    End Sub
+
+    ''' <summary>Answers the next modal form a second after it opens, once it has drawn itself.</summary>
+    Public Sub AnswerLater(handler As Action(Of Form))
         Answer(
             Sub(f)
                 Dim later As New Timer With {.Interval = 1000}
                 AddHandler later.Tick,
                     Sub()
                         later.Stop()
-                        Dim flags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
-                        CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dialog), ComboBox).Text = path
-                        CType(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dialog), Button).PerformClick()
+                        handler(f)
                     End Sub
                 later.Start()
             End Sub)
