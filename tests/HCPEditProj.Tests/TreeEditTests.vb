@@ -21,7 +21,7 @@ Public Class TreeEditTests
 
                 Dim yn = Add(frm, Root(frm), frm.AddSelect)
                 Assert.Equal(HCPObjClass.HCPType.CaseSelection, Hcp(yn).Type)
-                Assert.Equal({"Yes", "No"}, yn.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+                Assert.Equal({"Yes", "No"}, Texts(yn))
                 Assert.All(yn.Nodes.Cast(Of TreeNode), Sub(n) Assert.Equal(HCPObjClass.HCPType.CasePattern, Hcp(n).Type))
                 frm.ListTree.SelectedNode = yn
                 Assert.True(frm.AddCasePtn.Enabled)
@@ -29,7 +29,7 @@ Public Class TreeEditTests
                 Assert.Equal({"Case", "CasePattern"}, {ptn.Text, Hcp(ptn).Type.ToString})
 
                 Dim cas = Add(frm, Root(frm), frm.AddCase)
-                Assert.Equal({"Case"}, cas.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+                Assert.Equal({"Case"}, Texts(cas))
                 frm.ListTree.SelectedNode = man
                 Assert.False(frm.AddCasePtn.Enabled)
 
@@ -61,7 +61,7 @@ Public Class TreeEditTests
                     item.PerformClick()
                 Next
                 Assert.Equal({"追加不可", "追加不可"}, Ui.Shown)
-                Assert.Equal({"Jump", "Return"}, parent.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).OrderBy(Function(t) t))
+                Assert.Equal({"Jump", "Return"}, Texts(parent).OrderBy(Function(t) t))
 
                 frm.ListTree.SelectedNode = parent
                 Assert.False(frm.AddExCase.Enabled)
@@ -83,18 +83,18 @@ Public Class TreeEditTests
                 Dim rep = Add(frm, Root(frm), frm.AddDoWhile)
                 frm.ListTree.SelectedNode = rep
                 frm.AddManage.PerformClick()
-                Assert.Equal({"Event", "EOF"}, rep.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+                Assert.Equal({"Event", "EOF"}, Texts(rep))
 
                 Dim head = Add(frm, Root(frm), frm.AddWhile)
                 frm.ListTree.SelectedNode = head
                 frm.AddManage.PerformClick()
-                Assert.Equal({"EOF", "Event"}, head.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+                Assert.Equal({"EOF", "Event"}, Texts(head))
 
                 Dim parent = Add(frm, Root(frm), frm.AddManage)
                 Add(frm, parent, frm.AddSubRet)
                 frm.ListTree.SelectedNode = parent
                 frm.AddSub.PerformClick()
-                Assert.Equal({"SubRoutine", "Return"}, parent.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+                Assert.Equal({"SubRoutine", "Return"}, Texts(parent))
             End Sub)
     End Sub
 
@@ -107,7 +107,7 @@ Public Class TreeEditTests
                 frm.InsModeChk.Checked = True
                 frm.ListTree.SelectedNode = first
                 frm.AddWhile.PerformClick()
-                Assert.Equal({"Repeat", "SubRoutine"}, Root(frm).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+                Assert.Equal({"Repeat", "SubRoutine"}, Texts(Root(frm)))
                 Assert.Equal("EOF", Root(frm).Nodes(0).Nodes(0).Text)
                 frm.ListTree.SelectedNode = Root(frm)
                 frm.AddManage.PerformClick()
@@ -206,7 +206,7 @@ Public Class TreeEditTests
                 frm.ListTree.SelectedNode = cas
                 Ui.Answer(DialogResult.OK)
                 frm.DeleteItem.PerformClick()
-                Assert.Equal({"Return"}, Root(frm).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+                Assert.Equal({"Return"}, Texts(Root(frm)))
             End Sub)
     End Sub
 
@@ -227,7 +227,7 @@ Public Class TreeEditTests
                 frm.ListTree.ExpandAll()
 
                 Drop(frm, ret, b, 8)
-                Assert.Equal({"Event", "Return", "SubRoutine"}, Root(frm).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+                Assert.Equal({"Event", "Return", "SubRoutine"}, Texts(Root(frm)))
                 Assert.Equal({False, True, False}, {Hcp(a).HasReturn, Hcp(Root(frm)).HasReturn, Hcp(b).HasReturn})
 
                 Drop(frm, jmp, b, 0)
@@ -236,10 +236,10 @@ Public Class TreeEditTests
 
                 frm.ListTree.ExpandAll()
                 Drop(frm, b, b.Nodes(0), 0)
-                Assert.Equal({"Event", "Return", "SubRoutine"}, Root(frm).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+                Assert.Equal({"Event", "Return", "SubRoutine"}, Texts(Root(frm)))
 
                 Drop(frm, Root(frm).LastNode, a, 0)
-                Assert.Equal({"Event", "Return"}, Root(frm).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+                Assert.Equal({"Event", "Return"}, Texts(Root(frm)))
                 Assert.Equal("Jump", a.Nodes(0).Nodes(0).Text)
             End Sub)
     End Sub

@@ -97,7 +97,6 @@ Friend Module Ui
     End Sub
 
     Private Sub AnswerOpenForms(sender As Object, e As EventArgs)
-        answered.RemoveAll(Function(f) Not f.Visible)
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
             If f.Modal AndAlso f.Visible AndAlso Not answered.Contains(f) Then
                 answered.Add(f)
@@ -134,5 +133,10 @@ Friend Module Ui
 
     Public Function Hcp(n As TreeNode) As HCPObjClass
         Return CType(n.Tag, HCPObjClass)
+    End Function
+
+    ''' <summary>The labels of a node's children, in order.</summary>
+    Public Function Texts(n As TreeNode) As IEnumerable(Of String)
+        Return n.Nodes.Cast(Of TreeNode).Select(Function(c) c.Text)
     End Function
 End Module
