@@ -1477,7 +1477,10 @@ Public Class HCPEditorMainFrm
     Private Sub MenuPrintPrev_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuPrintPrev.Click
         Me.PrintPrevDialog.Document = Me.PrintDoc
         Me.PrintPrevDialog.Document.DocumentName = "HCP Editor Document"
+        ' Mono's preview leaves its own controller on the document; put the old one back for 印刷.
+        Dim controller = Me.PrintDoc.PrintController
         Me.PrintPrevDialog.ShowDialog()
+        Me.PrintDoc.PrintController = controller
     End Sub
 
     Private Sub MenuPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuPrint.Click

@@ -8,11 +8,13 @@ Public Class PrintTests
     End Sub
 
     <Fact>
-    Public Sub PrintWritesAPdfOfTheChartOnTheStandInPrinter()
+    Public Sub PrintAfterAPreviewWritesAPdfOfTheChartOnTheStandInPrinter()
         Ui.Run(
             Sub()
                 Dim frm = Ui.NewMain()
                 frm.DrawHCP.PerformClick()
+                Ui.AnswerLater(Sub(f) f.Close())
+                frm.MenuPrintPrev.PerformClick()
                 Dim folder = Directory.CreateDirectory(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF"))
                 Dim start = DateTime.Now.AddSeconds(-1)
                 Ui.Answer(AddressOf Accept)
