@@ -1478,7 +1478,7 @@ Public Class HCPEditorMainFrm
         Me.PrintPrevDialog.Document = Me.PrintDoc
         Me.PrintPrevDialog.Document.DocumentName = "HCP Editor Document"
         ' Mono's preview leaves its own controller on the document; put the old one back for 印刷.
-        Dim controller = Me.PrintDoc.PrintController
+        Dim controller As PrintController = Me.PrintDoc.PrintController
         Me.PrintPrevDialog.ShowDialog()
         Me.PrintDoc.PrintController = controller
     End Sub
