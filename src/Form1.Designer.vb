@@ -441,7 +441,7 @@ Partial Class Form1
         'SavePic
         '
         Me.SavePic.Index = 3
-        Me.SavePic.Shortcut = System.Windows.Forms.Shortcut.CtrlShiftS
+        Me.SavePic.Shortcut = System.Windows.Forms.Shortcut.CtrlShiftI
         Me.SavePic.Text = "画像を保存(&S)"
         '
         'VerInfo

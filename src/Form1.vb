@@ -72,6 +72,8 @@ Public Class Form1
     Private Sub SetExp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SetExc.Click
         Dim hcp As HCPObjClass
 
+        ' A right-click on empty tree space leaves no node selected.
+        If ListTree.SelectedNode Is Nothing Then Exit Sub
         hcp = ListTree.SelectedNode.Tag
         If Not (hcp Is Nothing) Then
             ' The menu item inverts the flag itself, then syncs the menu check, the toolbar toggle
@@ -98,6 +100,8 @@ Public Class Form1
         Dim curHcp As HCPObjClass
         Dim parentHcp As HCPObjClass
 
+        ' A right-click on empty tree space leaves no node selected.
+        If ListTree.SelectedNode Is Nothing Then Exit Sub
         ' The root has no parent and is never deleted.
         If Not (ListTree.SelectedNode.Parent Is Nothing) Then
             curHcp = ListTree.SelectedNode.Tag
@@ -109,9 +113,14 @@ Public Class Form1
 
                 If MessageBox.Show("本当に削除しますか? 削除する場合、つながっている深層部(子ツリー)も一緒に削除されます。", "確認", MessageBoxButtons.OKCancel, MessageBoxIcon.Warning) = DialogResult.OK Then
                     parentHcp = ListTree.SelectedNode.Parent.Tag
-                    ' Clearing HasReturn lets the parent accept a new return later.
+                    ' Clearing the flag lets the parent accept a new return, jump or exception case
+                    ' later.
                     If curHcp.Type = HCPObjClass.HCPType.SubReturn Then
                         parentHcp.HasReturn = False
+                    ElseIf curHcp.Type = HCPObjClass.HCPType.Jump Then
+                        parentHcp.HasJump = False
+                    ElseIf curHcp.Type = HCPObjClass.HCPType.ExceptionCase Then
+                        parentHcp.HasExceptionRequirement = False
                     End If
                     ' Remove takes the whole subtree with it, as the confirmation text warns.
                     ListTree.SelectedNode.Remove()
@@ -613,7 +622,8 @@ Public Class Form1
         targetNode = CType(sender, TreeView).GetNodeAt(targetPoint)
         ' Dropping onto the dragged node or any of its descendants is refused, because the subtree
         ' would end up inside itself.
-        If targetNode IsNot Nothing AndAlso GetChildNode(movedNode, targetNode) = False Then
+        ' Data dragged in from another program holds no TreeNode and is refused too.
+        If targetNode IsNot Nothing AndAlso movedNode IsNot Nothing AndAlso GetChildNode(movedNode, targetNode) = False Then
             ' Selecting and expanding the hovered node gives feedback and opens collapsed branches
             ' during the drag.
             ListTree.SelectedNode = targetNode
@@ -636,7 +646,9 @@ Public Class Form1
             movedNode = e.Data.GetData("System.Windows.Forms.TreeNode")
             oldParent = movedNode.Parent
             targetNode = CType(sender, TreeView).GetNodeAt(movePoint)
-            If (targetNode IsNot Nothing) AndAlso Not GetChildNode(movedNode, targetNode) Then
+            ' Nothing can go before the root as its sibling, so a Ctrl drop on the root is ignored.
+            If (targetNode IsNot Nothing) AndAlso Not GetChildNode(movedNode, targetNode) AndAlso _
+                    (targetNode.Parent IsNot Nothing Or (e.KeyState And 8) = 0) Then
                 ' Bit 8 of KeyState is the Ctrl key. With Ctrl the item lands just before the
                 ' target as its sibling; without it, the item becomes the target's last child.
                 If (e.KeyState And 8) = 8 Then
@@ -654,10 +666,10 @@ Public Class Form1
                 End If
                 newImage = movedNode.Tag
                 If newImage.Type = HCPObjClass.HCPType.SubReturn Then
-                    targetImage = targetNode.Tag
+                    targetImage = newNode.Tag
                     oldImage = oldParent.Tag
-                    targetImage.HasReturn = True
                     oldImage.HasReturn = False
+                    targetImage.HasReturn = True
 
                 ElseIf newImage.Type = HCPObjClass.HCPType.Jump Then
                     newParentImage = newNode.Tag
@@ -667,6 +679,11 @@ Public Class Form1
                     ' own parent.
                     oldParentImage.HasJump = False
                     newParentImage.HasJump = True
+                ElseIf newImage.Type = HCPObjClass.HCPType.ExceptionCase Then
+                    newParentImage = newNode.Tag
+                    oldParentImage = oldParent.Tag
+                    oldParentImage.HasExceptionRequirement = False
+                    newParentImage.HasExceptionRequirement = True
                 End If
 
                 ' The original is removed after its clone is placed, so the net effect is a move.
@@ -760,6 +777,7 @@ Public Class Form1
         y = hcpWidth
         x = 5
         DrawHCPObjSize(ListTree.Nodes, x, y, myg)
+        myg.Dispose()
         MyBmp.Dispose()
 
         MyBmp = New Bitmap(x, y)
@@ -1030,6 +1048,9 @@ Public Class Form1
             g.DrawEllipse(pen, x, y, hcpWidth, hcpWidth)
             g.DrawString(n.Text, fnt, brush, x + hcpWidth + hcpSpace, y)
         End If
+        pen.Dispose()
+        brush.Dispose()
+        fnt.Dispose()
 
     End Sub
 
@@ -1260,6 +1281,7 @@ Public Class Form1
                 'Ctypeキャストは利用不可
                 regbmp = mybmp.Clone(New Rectangle(ptx, pty, destBmpW, destBmpH), Imaging.PixelFormat.DontCare)
                 e.Graphics.DrawImage(regbmp, e.MarginBounds.X, e.MarginBounds.Y + hdrsize + cmntLen, destBmpW, destBmpH)
+                regbmp.Dispose()
             Else
                 destBmpH = 0
                 destBmpW = 0
@@ -1270,7 +1292,7 @@ Public Class Form1
             If DrawPictBox.Image.Width - ptx <= e.MarginBounds.Width Then
                 ptx = 0
                 '縦幅(子ノード)の印刷
-                If (DrawPictBox.Image.Height + cmntLen - pty) < e.MarginBounds.Height Then
+                If (DrawPictBox.Image.Height + cmntLen - pty) <= e.MarginBounds.Height - hdrsize - ftrsize Then
                     '全部印刷可能なら終了
                     e.HasMorePages = False
                     ' Resetting the statics here lets the next print or preview start again at the
@@ -1432,9 +1454,12 @@ Public Class Form1
                 fs = New System.IO.FileStream(OpenHCPDialog.FileName, IO.FileMode.Open)
                 sr = New System.IO.StreamReader(fs)
 
-                OpenHcp(sr)
-                sr.Close()
-                fs.Close()
+                Try
+                    OpenHcp(sr)
+                Finally
+                    sr.Close()
+                    fs.Close()
+                End Try
                 ' This makes overwrite-save target the file just opened.
                 SaveHCPDialog.FileName = OpenHCPDialog.FileName
             End If
@@ -1611,9 +1636,16 @@ Public Class Form1
             Case HCPObjClass.HCPType.SubReturn
                 newNode.ImageIndex = 7
                 newNode.SelectedImageIndex = 7
+                ' A loaded return, jump or exception case marks its parent, as adding one does.
+                CType(newNode.Parent.Tag, HCPObjClass).HasReturn = True
             Case HCPObjClass.HCPType.Jump
                 newNode.ImageIndex = 9
                 newNode.SelectedImageIndex = 9
+                CType(newNode.Parent.Tag, HCPObjClass).HasJump = True
+            Case HCPObjClass.HCPType.ExceptionCase
+                newNode.ImageIndex = 8
+                newNode.SelectedImageIndex = 8
+                CType(newNode.Parent.Tag, HCPObjClass).HasExceptionRequirement = True
             Case Else
                 newNode.ImageIndex = 0
                 newNode.SelectedImageIndex = 0
@@ -1806,8 +1838,6 @@ Public Class Form1
         node = ListTree.SelectedNode
         hcp = node.Tag
         If Not (hcp Is Nothing) Then
-            hcp.Type = hcptype
-
             With node
                 Select Case hcptype
                     Case HCPObjClass.HCPType.Manage
@@ -1853,6 +1883,13 @@ Public Class Form1
                         .SelectedImageIndex = 9
                 End Select
             End With
+            ' A return or jump changed into another type gives up its parent's flag.
+            If Not (node.Parent Is Nothing) AndAlso Not (node.Parent.Tag Is Nothing) Then
+                parenthcp = node.Parent.Tag
+                If hcp.Type = HCPObjClass.HCPType.SubReturn Then parenthcp.HasReturn = False
+                If hcp.Type = HCPObjClass.HCPType.Jump Then parenthcp.HasJump = False
+            End If
+            hcp.Type = hcptype
 
         Else
             node.Tag = New HCPObjClass(ListTree.SelectedNode.Text, HCPObjClass.HCPType.Manage)

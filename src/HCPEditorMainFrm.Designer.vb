@@ -353,7 +353,7 @@ Partial Class HCPEditorMainFrm
         'MenuPrintPrev
         '
         Me.MenuPrintPrev.Index = 1
-        Me.MenuPrintPrev.Shortcut = System.Windows.Forms.Shortcut.CtrlV
+        Me.MenuPrintPrev.Shortcut = System.Windows.Forms.Shortcut.CtrlR
         Me.MenuPrintPrev.Text = "印刷プレビュー(&R)..."
         '
         'MenuPageSetup

@@ -69,6 +69,8 @@ Public Class HCPEditorMainFrm
     Private Sub SetExp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SetExc.Click
         Dim hcpobj As HCPObjClass
 
+        ' A right-click on empty tree space leaves no node selected.
+        If Me.ListTree.SelectedNode Is Nothing Then Exit Sub
         hcpobj = CType(Me.ListTree.SelectedNode.Tag, HCPObjClass)
         If hcpobj IsNot Nothing Then
             hcpobj.IsException = Not hcpobj.IsException
@@ -91,6 +93,8 @@ Public Class HCPEditorMainFrm
     Private Sub DeleteItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteItem.Click
         Dim sel As HCPObjClass
 
+        ' A right-click on empty tree space leaves no node selected.
+        If Me.ListTree.SelectedNode Is Nothing Then Exit Sub
         ' A node without a parent, the root, cannot be deleted.
         If Not Me.ListTree.SelectedNode.Parent Is Nothing Then
 
@@ -110,9 +114,14 @@ Public Class HCPEditorMainFrm
                     Dim psel As HCPObjClass
                     psel = CType(Me.ListTree.SelectedNode.Parent.Tag, HCPObjClass)
 
-                    ' Clearing the flag lets another return be added under the same parent.
+                    ' Clearing the flag lets another return, jump or exception case be added under
+                    ' the same parent.
                     If sel.Type = HCPObjClass.HCPType.SubReturn Then
                         psel.HasReturn = False
+                    ElseIf sel.Type = HCPObjClass.HCPType.Jump Then
+                        psel.HasJump = False
+                    ElseIf sel.Type = HCPObjClass.HCPType.ExceptionCase Then
+                        psel.HasExceptionRequirement = False
                     End If
 
                     Me.ListTree.SelectedNode.Remove()
@@ -685,7 +694,8 @@ Public Class HCPEditorMainFrm
         Dim selectNode As TreeNode = CType(e.Data.GetData("System.Windows.Forms.TreeNode"), TreeNode)
 
         'ドロップする
-        If GetChildNode(selectNode, CType(sender, TreeView).GetNodeAt(p)) = False Then
+        ' Data dragged in from another program holds no TreeNode and is refused.
+        If selectNode IsNot Nothing AndAlso GetChildNode(selectNode, CType(sender, TreeView).GetNodeAt(p)) = False Then
             ' Hovering selects and expands the node under the pointer, so a drag can reach nested
             ' nodes.
             Me.ListTree.SelectedNode = CType(sender, TreeView).GetNodeAt(p)
@@ -720,7 +730,9 @@ Public Class HCPEditorMainFrm
 
             targetNode = CType(sender, TreeView).GetNodeAt(p)
 
-            If targetNode IsNot Nothing Then
+            ' Nothing can go before the root as its sibling, so a Ctrl drop on the root is ignored.
+            If targetNode IsNot Nothing AndAlso _
+                    (targetNode.Parent IsNot Nothing Or (e.KeyState And (1 << 3)) = 0) Then
                 If GetChildNode(selectNode, targetNode) = False Then
                     'ドロップされたデータをドロップされた位置に挿入
                     Dim addedNode As TreeNode
@@ -765,6 +777,9 @@ Public Class HCPEditorMainFrm
                         oldParentHcp = CType(selectNodeParent.Tag, HCPObjClass)
                         oldParentHcp.HasJump = False
                         newParentHcp.HasJump = True
+                    ElseIf selhcp.Type = HCPObjClass.HCPType.ExceptionCase Then
+                        CType(selectNodeParent.Tag, HCPObjClass).HasExceptionRequirement = False
+                        CType(addedNode.Tag, HCPObjClass).HasExceptionRequirement = True
                     End If
                     ' The original goes last, after the copy is in place and the flags have been
                     ' read from its old parent.
@@ -861,6 +876,7 @@ Public Class HCPEditorMainFrm
         pos_h = hcpWidth
         pos_w = 5
         DrawHCPObjSize(Me.ListTree.Nodes, pos_w, pos_h, myg)
+        myg.Dispose()
         mygbmp.Dispose()
 
         ' オフスクリーンBMPとグラフィックスオブジェクトの生成
@@ -1180,6 +1196,9 @@ Public Class HCPEditorMainFrm
             g.DrawString(n.Text, Manfont, mybrush, _
                             x + hcpWidth + hcpSpace, y)
         End If
+        pen.Dispose()
+        mybrush.Dispose()
+        Manfont.Dispose()
     End Sub
 
     ''' <summary>
@@ -1441,6 +1460,7 @@ Public Class HCPEditorMainFrm
                                  e.MarginBounds.X, _
                                  e.MarginBounds.Y + vMargin + tbHeight, _
                                  imgCntX * printzoom, imgCntY * printzoom)
+                printImgRgn.Dispose()
             Else
                 'コメントが印刷範囲を超える
                 imgCntY = 0
@@ -1650,10 +1670,12 @@ Public Class HCPEditorMainFrm
 
                 Dim sr As StreamReader
                 sr = New StreamReader(fs)
-                OpenHcp(sr)
-
-                sr.Close()
-                fs.Close()
+                Try
+                    OpenHcp(sr)
+                Finally
+                    sr.Close()
+                    fs.Close()
+                End Try
                 ' Overwrite save writes to SaveHCPDialog.FileName, so it targets the file just
                 ' opened.
                 Me.SaveHCPDialog.FileName = Me.OpenHCPDialog.FileName
@@ -1832,11 +1854,18 @@ Public Class HCPEditorMainFrm
             Case HCPObjClass.HCPType.SubReturn
                 newNode.ImageIndex = 7
                 newNode.SelectedImageIndex = 7
+                ' A loaded return, jump or exception case marks its parent, as adding one does.
+                CType(newNode.Parent.Tag, HCPObjClass).HasReturn = True
 
             Case HCPObjClass.HCPType.Jump
                 newNode.ImageIndex = 9
                 newNode.SelectedImageIndex = 9
+                CType(newNode.Parent.Tag, HCPObjClass).HasJump = True
 
+            Case HCPObjClass.HCPType.ExceptionCase
+                newNode.ImageIndex = 8
+                newNode.SelectedImageIndex = 8
+                CType(newNode.Parent.Tag, HCPObjClass).HasExceptionRequirement = True
 
             Case Else
                 newNode.ImageIndex = 0
@@ -2094,6 +2123,11 @@ Public Class HCPEditorMainFrm
                     Case Else
 
                 End Select
+                ' A return or jump changed into another type gives up its parent's flag.
+                If selectNode.Parent IsNot Nothing AndAlso selectNode.Parent.Tag IsNot Nothing Then
+                    If temphcpobj.Type = HCPObjClass.HCPType.SubReturn Then CType(selectNode.Parent.Tag, HCPObjClass).HasReturn = False
+                    If temphcpobj.Type = HCPObjClass.HCPType.Jump Then CType(selectNode.Parent.Tag, HCPObjClass).HasJump = False
+                End If
                 temphcpobj.Type = hcptype
             Else
                 selectNode.Tag = New HCPObjClass(Me.ListTree.SelectedNode.Text, _

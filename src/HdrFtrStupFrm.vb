@@ -240,11 +240,13 @@ Public Class HdrFtrStupFrm
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub LoadHeaderFooterSetting()
-        ' If the file is missing, the designer defaults stay in place.
+        ' If the file is missing, the designer defaults stay in place; if it is cut short or
+        ' damaged, so do those of the settings after the last one read.
+        Dim fs As StreamReader = Nothing
         Try
             ' Lines must be read in the order Save writes them: header flag, text and three
             ' alignment flags, then the same five for the footer.
-            Dim fs As New StreamReader("HeaderFooterSetting.setting", System.Text.Encoding.UTF8)
+            fs = New StreamReader("HeaderFooterSetting.setting", System.Text.Encoding.UTF8)
 
             ' Setting these raises the CheckedChanged and TextChanged handlers, so group
             ' enablement and the previews follow the loaded values.
@@ -263,6 +265,8 @@ Public Class HdrFtrStupFrm
             fs.Close()
         Catch ex As FileNotFoundException
 
+        Catch ex As InvalidCastException
+            fs.Close()
         End Try
     End Sub
 

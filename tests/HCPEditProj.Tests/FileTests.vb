@@ -58,6 +58,7 @@ second note
                 Dim root = frm.ListTree.Nodes(0)
                 Assert.Equal({"sel;CaseSelection", "eof;Manage", "loop;FirstCheckRepetition", "ret;SubReturn"}, root.Nodes.Cast(Of TreeNode).Select(Function(n) Hcp(n).ToString))
                 Assert.Equal({"yes;CasePattern", "no;CasePattern"}, root.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) Hcp(n).ToString))
+                Assert.True(Hcp(root).HasReturn)
                 Assert.True(Hcp(root.Nodes(1)).IsException)
                 Assert.Equal("eof;Jump", Hcp(root.Nodes(1).Nodes(0)).ToString)
                 Dim deep = root.Nodes(2).Nodes(0).Nodes(0)
@@ -85,6 +86,7 @@ second note
                 frm.OpenHcpMenu.PerformClick()
                 Assert.Equal("", frm.CommentsBox.Text)
                 Assert.Equal(4, frm.ListTree.Nodes(0).Nodes.Count)
+                Assert.True(Hcp(frm.ListTree.Nodes(0).Nodes(1)).HasJump)
             End Sub)
     End Sub
 

@@ -179,6 +179,9 @@ Public Class PrintTests
                 Try
                     Dim nextStart As New HdrFtrStupFrm
                     Assert.Equal({"True", "%pページ", "Far", "False"}, {nextStart.PrintHdrChk.Checked.ToString, nextStart.HdrTxt.Text, nextStart.HeaderAlign.ToString, nextStart.PrintFtrChk.Checked.ToString})
+                    File.WriteAllLines("HeaderFooterSetting.setting", {"True", "cut short"})
+                    nextStart = New HdrFtrStupFrm
+                    Assert.Equal({"True", "cut short"}, {nextStart.PrintHdrChk.Checked.ToString, nextStart.HdrTxt.Text})
                 Finally
                     File.Delete("HeaderFooterSetting.setting")
                 End Try

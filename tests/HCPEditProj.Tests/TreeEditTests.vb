@@ -132,6 +132,10 @@ Public Class TreeEditTests
 
                 Ui.Raise(frm.ItmBar, "OnButtonClick", New ToolBarButtonClickEventArgs(frm.FnBarJump))
                 Assert.Equal(HCPObjClass.HCPType.Jump, Hcp(item.LastNode).Type)
+
+                RightClickEmptySpace(frm)
+                frm.SetExc.PerformClick()
+                Assert.False(Hcp(item).IsException)
             End Sub)
     End Sub
 
@@ -150,6 +154,10 @@ Public Class TreeEditTests
                 Assert.Equal("C" & vbCrLf & "B", Hcp(item).Name)
                 Ui.Raise(frm.ListTree, "OnAfterLabelEdit", New NodeLabelEditEventArgs(item, Nothing))
                 Assert.Equal("C" & vbCrLf & "B", Hcp(item).Name)
+
+                Dim processCmdKey = GetType(Control).GetMethod("ProcessCmdKey", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+                processCmdKey.Invoke(frm.hcpNameTxt, {New Message(), Keys.Control Or Keys.V})
+                Assert.Empty(Ui.Shown)
             End Sub)
     End Sub
 
@@ -165,6 +173,9 @@ Public Class TreeEditTests
                 frm.CngToRet.PerformClick()
                 Assert.Equal({"SubReturn", "7"}, {Hcp(item).Type.ToString, item.ImageIndex.ToString})
                 Assert.True(Hcp(Root(frm)).HasReturn)
+                frm.CngToMan.PerformClick()
+                Assert.False(Hcp(Root(frm)).HasReturn)
+                frm.CngToRet.PerformClick()
 
                 Add(frm, Root(frm), frm.AddJump)
                 For Each change In {frm.CngToRet, frm.CngToJmp}
@@ -207,7 +218,27 @@ Public Class TreeEditTests
                 Ui.Answer(DialogResult.OK)
                 frm.DeleteItem.PerformClick()
                 Assert.Equal({"Return"}, Texts(Root(frm)))
+
+                frm.ListTree.SelectedNode = Root(frm)
+                frm.SetExc.PerformClick()
+                For Each item In {frm.AddJump, frm.AddExCase}
+                    frm.ListTree.SelectedNode = Add(frm, Root(frm), item)
+                    Ui.Answer(DialogResult.OK)
+                    frm.DeleteItem.PerformClick()
+                    Add(frm, Root(frm), item)
+                Next
+                Assert.Equal({"Jump", "Return", "(Exception)"}, Texts(Root(frm)).OrderBy(Function(t) t.Length))
+
+                RightClickEmptySpace(frm)
+                frm.DeleteItem.PerformClick()
+                Assert.Equal(3, Root(frm).Nodes.Count)
             End Sub)
+    End Sub
+
+    ''' <summary>A right-click below the last node, where the program clears the selection.</summary>
+    Private Shared Sub RightClickEmptySpace(frm As HCPEditorMainFrm)
+        Ui.Raise(frm.ListTree, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, 5, frm.ListTree.ClientSize.Height - 5, 0))
+        Assert.Null(frm.ListTree.SelectedNode)
     End Sub
 
     Private Shared Sub Drop(frm As HCPEditorMainFrm, moved As TreeNode, target As TreeNode, keys As Integer)
@@ -241,6 +272,18 @@ Public Class TreeEditTests
                 Drop(frm, Root(frm).LastNode, a, 0)
                 Assert.Equal({"Event", "Return"}, Texts(Root(frm)))
                 Assert.Equal("Jump", a.Nodes(0).Nodes(0).Text)
+
+                Drop(frm, a, Root(frm), 8)
+                Assert.Equal({"Event", "Return"}, Texts(Root(frm)))
+                frm.ListTree.SelectedNode = a
+                frm.SetExc.PerformClick()
+                Drop(frm, Add(frm, a, frm.AddExCase), Root(frm), 0)
+                Assert.Equal({False, True}, {Hcp(a).HasExceptionRequirement, Hcp(Root(frm)).HasExceptionRequirement})
+
+                Dim p = frm.ListTree.PointToScreen(New Point(a.Bounds.X + 2, a.Bounds.Y + a.Bounds.Height \ 2))
+                Dim over As New DragEventArgs(New DataObject("text"), 0, p.X, p.Y, DragDropEffects.Move, DragDropEffects.Move)
+                Ui.Raise(frm.ListTree, "OnDragOver", over)
+                Assert.Equal(DragDropEffects.None, over.Effect)
             End Sub)
     End Sub
 End Class
