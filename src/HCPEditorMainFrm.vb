@@ -2125,8 +2125,10 @@ Public Class HCPEditorMainFrm
                 End Select
                 ' A return or jump changed into another type gives up its parent's flag.
                 If selectNode.Parent IsNot Nothing AndAlso selectNode.Parent.Tag IsNot Nothing Then
-                    If temphcpobj.Type = HCPObjClass.HCPType.SubReturn Then CType(selectNode.Parent.Tag, HCPObjClass).HasReturn = False
-                    If temphcpobj.Type = HCPObjClass.HCPType.Jump Then CType(selectNode.Parent.Tag, HCPObjClass).HasJump = False
+                    Dim parenthcpobj As HCPObjClass
+                    parenthcpobj = CType(selectNode.Parent.Tag, HCPObjClass)
+                    If temphcpobj.Type = HCPObjClass.HCPType.SubReturn Then parenthcpobj.HasReturn = False
+                    If temphcpobj.Type = HCPObjClass.HCPType.Jump Then parenthcpobj.HasJump = False
                 End If
                 temphcpobj.Type = hcptype
             Else

@@ -241,8 +241,13 @@ Public Class TreeEditTests
         Assert.Null(frm.ListTree.SelectedNode)
     End Sub
 
+    ''' <summary>The screen point on a node's label, where a drag event over it is raised.</summary>
+    Private Shared Function PointOn(frm As HCPEditorMainFrm, target As TreeNode) As Point
+        Return frm.ListTree.PointToScreen(New Point(target.Bounds.X + 2, target.Bounds.Y + target.Bounds.Height \ 2))
+    End Function
+
     Private Shared Sub Drop(frm As HCPEditorMainFrm, moved As TreeNode, target As TreeNode, keys As Integer)
-        Dim p = frm.ListTree.PointToScreen(New Point(target.Bounds.X + 2, target.Bounds.Y + target.Bounds.Height \ 2))
+        Dim p = PointOn(frm, target)
         Ui.Raise(frm.ListTree, "OnDragDrop", New DragEventArgs(New DataObject(moved), keys, p.X, p.Y, DragDropEffects.Move, DragDropEffects.Move))
     End Sub
 
@@ -280,7 +285,7 @@ Public Class TreeEditTests
                 Drop(frm, Add(frm, a, frm.AddExCase), Root(frm), 0)
                 Assert.Equal({False, True}, {Hcp(a).HasExceptionRequirement, Hcp(Root(frm)).HasExceptionRequirement})
 
-                Dim p = frm.ListTree.PointToScreen(New Point(a.Bounds.X + 2, a.Bounds.Y + a.Bounds.Height \ 2))
+                Dim p = PointOn(frm, a)
                 Dim over As New DragEventArgs(New DataObject("text"), 0, p.X, p.Y, DragDropEffects.Move, DragDropEffects.Move)
                 Ui.Raise(frm.ListTree, "OnDragOver", over)
                 Assert.Equal(DragDropEffects.None, over.Effect)
