@@ -28,15 +28,15 @@ Public Class HCPObjClass
     ''' <summary>
     ''' Stored apart from HasExceptionRequirement; setting one never changes the other.
     ''' </summary>
-    Private ExceptionEvent As Boolean
+    Private _IsException As Boolean
 
     ''' <summary>
     ''' These flags are independent of Type, so setting Type to SubReturn, Jump or ExceptionCase
     ''' does not set them.
     ''' </summary>
-    Private SubReturn As Boolean = False
-    Private objectHasJump As Boolean = False
-    Private objectHasException As Boolean = False
+    Private _HasReturn As Boolean = False
+    Private _HasJump As Boolean = False
+    Private _HasExceptionRequirement As Boolean = False
 
     Public Sub New()
         MyBase.New()
@@ -57,26 +57,26 @@ Public Class HCPObjClass
     End Function
     Public Property HasReturn() As Boolean
         Get
-            Return Me.SubReturn
+            Return Me._HasReturn
         End Get
         Set(ByVal value As Boolean)
-            Me.SubReturn = value
+            Me._HasReturn = value
         End Set
     End Property
     Public Property HasJump() As Boolean
         Get
-            Return Me.objectHasJump
+            Return Me._HasJump
         End Get
         Set(ByVal value As Boolean)
-            Me.objectHasJump = value
+            Me._HasJump = value
         End Set
     End Property
     Public Property HasExceptionRequirement() As Boolean
         Get
-            Return Me.objectHasException
+            Return Me._HasExceptionRequirement
         End Get
         Set(ByVal value As Boolean)
-            Me.objectHasException = value
+            Me._HasExceptionRequirement = value
         End Set
     End Property
     Public Property Type() As HCPType
@@ -106,10 +106,10 @@ Public Class HCPObjClass
 
     Public Property IsException() As Boolean
         Get
-            Return ExceptionEvent
+            Return _IsException
         End Get
         Set(ByVal value As Boolean)
-            ExceptionEvent = value
+            _IsException = value
         End Set
     End Property
 End Class
