@@ -150,7 +150,6 @@ Public Class Form1
     ''' </summary>
     Private Function AddHCPObj(ByVal type As HCPObjClass.HCPType, ByVal n As TreeNode, ByVal nodetxt As String) As System.Windows.Forms.TreeNode
         Dim newNode As TreeNode
-        Dim parentNode As TreeNode
         Dim newhcp As HCPObjClass
         Dim parenthcp As HCPObjClass
 
@@ -173,9 +172,8 @@ Public Class Form1
                     Else
                         n.Nodes.Add(newNode)
                     End If
-                    parentNode = newNode
                 Else
-                    parentNode = n.Nodes.Add("NoEvent")
+                    newNode = n.Nodes.Add("NoEvent")
                 End If
             Else
                 ' An untagged node gets a Manage object named after its label before it can hold
@@ -184,80 +182,80 @@ Public Class Form1
                 n.Tag = hcpobj
                 hcpobj.Name = n.Text
                 hcpobj.Type = HCPObjClass.HCPType.Manage
-                parenthcp = n.Tag
-                parentNode = n.Nodes.Add("NoEvent")
+                parenthcp = hcpobj
+                newNode = n.Nodes.Add("NoEvent")
             End If
 
-            parentNode.Tag = New HCPObjClass(nodetxt, type)
-            newhcp = parentNode.Tag
-            parentNode.Text = nodetxt
+            newNode.Tag = New HCPObjClass(nodetxt, type)
+            newhcp = newNode.Tag
+            newNode.Text = nodetxt
 
             Select Case (type)
                 Case HCPObjClass.HCPType.Manage
-                    parentNode.ImageIndex = 0
-                    parentNode.SelectedImageIndex = 0
+                    newNode.ImageIndex = 0
+                    newNode.SelectedImageIndex = 0
 
                 Case HCPObjClass.HCPType.Selection
-                    parentNode.ImageIndex = 1
-                    parentNode.SelectedImageIndex = 1
+                    newNode.ImageIndex = 1
+                    newNode.SelectedImageIndex = 1
                     ' A yes/no selection is stored as a case selection with two cases named Yes
                     ' and No, so drawing and menus only ever see CaseSelection.
                     newhcp.Type = HCPObjClass.HCPType.CaseSelection
-                    AddHCPObj(HCPObjClass.HCPType.CasePattern, parentNode, "Yes")
-                    AddHCPObj(HCPObjClass.HCPType.CasePattern, parentNode, "No")
+                    AddHCPObj(HCPObjClass.HCPType.CasePattern, newNode, "Yes")
+                    AddHCPObj(HCPObjClass.HCPType.CasePattern, newNode, "No")
 
                 Case HCPObjClass.HCPType.SelectYes
-                    parentNode.ImageIndex = 1
-                    parentNode.SelectedImageIndex = 1
-                    parentNode.Text = "Yes"
+                    newNode.ImageIndex = 1
+                    newNode.SelectedImageIndex = 1
+                    newNode.Text = "Yes"
 
                 Case HCPObjClass.HCPType.SelectNo
-                    parentNode.ImageIndex = 1
-                    parentNode.SelectedImageIndex = 1
-                    parentNode.Text = "No"
+                    newNode.ImageIndex = 1
+                    newNode.SelectedImageIndex = 1
+                    newNode.Text = "No"
 
                 Case HCPObjClass.HCPType.CaseSelection
-                    parentNode.ImageIndex = 1
-                    parentNode.SelectedImageIndex = 1
+                    newNode.ImageIndex = 1
+                    newNode.SelectedImageIndex = 1
                     ' A case selection starts with one case, and DeleteItem refuses to remove the
                     ' last remaining case.
-                    AddHCPObj(HCPObjClass.HCPType.CasePattern, parentNode, "Case")
+                    AddHCPObj(HCPObjClass.HCPType.CasePattern, newNode, "Case")
 
                 Case HCPObjClass.HCPType.CasePattern
-                    parentNode.ImageIndex = 2
-                    parentNode.SelectedImageIndex = 2
+                    newNode.ImageIndex = 2
+                    newNode.SelectedImageIndex = 2
 
                 Case HCPObjClass.HCPType.FirstCheckRepetition
-                    parentNode.ImageIndex = 3
-                    parentNode.SelectedImageIndex = 3
-                    AddHCPObj(HCPObjClass.HCPType.EOF, parentNode, "EOF")
+                    newNode.ImageIndex = 3
+                    newNode.SelectedImageIndex = 3
+                    AddHCPObj(HCPObjClass.HCPType.EOF, newNode, "EOF")
 
                 Case HCPObjClass.HCPType.EndCheckRepetition
-                    parentNode.ImageIndex = 4
-                    parentNode.SelectedImageIndex = 4
-                    AddHCPObj(HCPObjClass.HCPType.EOF, parentNode, "EOF")
+                    newNode.ImageIndex = 4
+                    newNode.SelectedImageIndex = 4
+                    AddHCPObj(HCPObjClass.HCPType.EOF, newNode, "EOF")
 
                 Case HCPObjClass.HCPType.EOF
-                    parentNode.ImageIndex = 0
-                    parentNode.SelectedImageIndex = 0
+                    newNode.ImageIndex = 0
+                    newNode.SelectedImageIndex = 0
                     ' EOF is only a build step. It is stored as an exception Manage item that has
                     ' an exception condition and a jump beneath it.
                     newhcp.Type = HCPObjClass.HCPType.Manage
                     newhcp.IsException = True
-                    AddHCPObj(HCPObjClass.HCPType.ExceptionCase, parentNode, "(EOF)")
-                    AddHCPObj(HCPObjClass.HCPType.Jump, parentNode, "Exception")
+                    AddHCPObj(HCPObjClass.HCPType.ExceptionCase, newNode, "(EOF)")
+                    AddHCPObj(HCPObjClass.HCPType.Jump, newNode, "Exception")
 
                 Case HCPObjClass.HCPType.SubRoutine
-                    parentNode.ImageIndex = 6
-                    parentNode.SelectedImageIndex = 6
+                    newNode.ImageIndex = 6
+                    newNode.SelectedImageIndex = 6
 
                 Case HCPObjClass.HCPType.SubReturn
-                    parentNode.ImageIndex = 7
-                    parentNode.SelectedImageIndex = 7
+                    newNode.ImageIndex = 7
+                    newNode.SelectedImageIndex = 7
                     ' Only one return is allowed per parent. The node was already inserted above,
                     ' so a refusal has to remove it again.
                     If parenthcp.HasReturn = True Then
-                        parentNode.Remove()
+                        newNode.Remove()
                         MessageBox.Show("すでに返りは設定されています。", "追加不可", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                         Return Nothing
                     Else
@@ -265,11 +263,11 @@ Public Class Form1
                     End If
 
                 Case HCPObjClass.HCPType.Jump
-                    parentNode.ImageIndex = 9
-                    parentNode.SelectedImageIndex = 9
+                    newNode.ImageIndex = 9
+                    newNode.SelectedImageIndex = 9
                     ' The same one-per-parent rule applies to jumps, tracked by HasJump.
                     If parenthcp.HasJump = True Then
-                        parentNode.Remove()
+                        newNode.Remove()
                         MessageBox.Show("すでに飛び越しは設定されています。", "追加不可", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                         Return Nothing
                     Else
@@ -277,20 +275,20 @@ Public Class Form1
                     End If
 
                 Case HCPObjClass.HCPType.ExceptionCase
-                    parentNode.ImageIndex = 8
-                    parentNode.SelectedImageIndex = 8
+                    newNode.ImageIndex = 8
+                    newNode.SelectedImageIndex = 8
                     ' The same rule applies to exception conditions, tracked by
                     ' HasExceptionRequirement.
                     If parenthcp.HasExceptionRequirement = True Then
-                        parentNode.Remove()
+                        newNode.Remove()
                         MessageBox.Show("すでに例外条件は設定されています。", "追加不可", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                         Return Nothing
                     Else
                         parenthcp.HasExceptionRequirement = True
                     End If
                 Case Else
-                    parentNode.ImageIndex = 0
-                    parentNode.SelectedImageIndex = 0
+                    newNode.ImageIndex = 0
+                    newNode.SelectedImageIndex = 0
             End Select
 
             n.Expand()

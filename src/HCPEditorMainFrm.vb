@@ -167,7 +167,7 @@ Public Class HCPEditorMainFrm
             Return Nothing
         Else
             Dim sel As HCPObjClass
-            Dim parentHcp As HCPObjClass
+            Dim newHcp As HCPObjClass
 
             sel = CType(n.Tag, HCPObjClass)
             If sel IsNot Nothing Then
@@ -196,14 +196,13 @@ Public Class HCPEditorMainFrm
                 n.Tag = newParentHcp
                 newParentHcp.Name = n.Text
                 newParentHcp.Type = HCPObjClass.HCPType.Manage
-                sel = CType(n.Tag, HCPObjClass)
+                sel = newParentHcp
                 newNode = n.Nodes.Add("NoEvent")
             End If
 
-            ' parentHcp holds the new node's own object, which some cases below change.
             newNode.Tag = New HCPObjClass(nodetxt, type)
 
-            parentHcp = CType(newNode.Tag, HCPObjClass)
+            newHcp = CType(newNode.Tag, HCPObjClass)
             newNode.Text = nodetxt
 
             Select Case type
@@ -216,7 +215,7 @@ Public Class HCPEditorMainFrm
                     newNode.SelectedImageIndex = 1
                     ' A Yes/No selection is stored as CaseSelection with two CasePattern children
                     ' named Yes and No.
-                    parentHcp.Type = HCPObjClass.HCPType.CaseSelection
+                    newHcp.Type = HCPObjClass.HCPType.CaseSelection
                     AddHCPObj(HCPObjClass.HCPType.CasePattern, newNode, "Yes")
                     AddHCPObj(HCPObjClass.HCPType.CasePattern, newNode, "No")
 
@@ -254,8 +253,8 @@ Public Class HCPEditorMainFrm
                 Case HCPObjClass.HCPType.EOF
                     newNode.ImageIndex = 0
                     newNode.SelectedImageIndex = 0
-                    parentHcp.Type = HCPObjClass.HCPType.Manage
-                    parentHcp.IsException = True
+                    newHcp.Type = HCPObjClass.HCPType.Manage
+                    newHcp.IsException = True
                     AddHCPObj(HCPObjClass.HCPType.ExceptionCase, newNode, "(EOF)")
                     AddHCPObj(HCPObjClass.HCPType.Jump, newNode, "Exception")
                 Case HCPObjClass.HCPType.SubRoutine
