@@ -413,7 +413,7 @@ Public Class Form1
 
     End Function
 
-    Private Sub ListTree_Selected(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs) Handles ListTree.BeforeSelect
+    Private Sub ListTree_BeforeSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs) Handles ListTree.BeforeSelect
         SetToolMenu(e.Node)
     End Sub
 
@@ -611,7 +611,7 @@ Public Class Form1
         e.Effect = DragDropEffects.Move
     End Sub
 
-    Private Sub Listtree_Drag(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles ListTree.DragOver
+    Private Sub ListTree_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles ListTree.DragOver
         Dim t As TreeView = sender
         Dim targetPoint As Point = t.PointToClient(New Point(e.X, e.Y))
         Dim movedNode As TreeNode
@@ -745,7 +745,7 @@ Public Class Form1
 
     End Sub
 
-    Private Sub ListTree_Move(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ListTree.MouseMove
+    Private Sub ListTree_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ListTree.MouseMove
 
     End Sub
 
@@ -1655,7 +1655,7 @@ Public Class Form1
         Me.Close()
     End Sub
 
-    Private Sub From1_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+    Private Sub Form1_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         ' End stops the process at once, so no further closing code runs.
         If MessageBox.Show("終了しますか？", "終了", MessageBoxButtons.OKCancel) = DialogResult.OK Then
             End

@@ -429,7 +429,7 @@ Public Class HCPEditorMainFrm
 
     End Sub
 
-    Private Sub ListTree_Selected(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs) Handles ListTree.BeforeSelect
+    Private Sub ListTree_BeforeSelect(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs) Handles ListTree.BeforeSelect
 
         SetToolMenu(e.Node)
 
@@ -684,7 +684,7 @@ Public Class HCPEditorMainFrm
         e.Effect = DragDropEffects.Move
     End Sub
 
-    Private Sub Listtree_Drag(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) _
+    Private Sub ListTree_DragOver(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) _
     Handles ListTree.DragOver
         Dim tv As TreeView = CType(sender, TreeView)
         'ドロップされた位置にある。TreeNodeを取得する
@@ -839,7 +839,7 @@ Public Class HCPEditorMainFrm
     End Sub
 
 
-    Private Sub ListTree_Move(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ListTree.MouseMove
+    Private Sub ListTree_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ListTree.MouseMove
 
     End Sub
 
@@ -1879,7 +1879,7 @@ Public Class HCPEditorMainFrm
         Close()
     End Sub
 
-    Private Sub From1_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+    Private Sub HCPEditorMainFrm_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 
         ' End stops the application at once; Cancel keeps the form open.
         If MessageBox.Show("終了しますか？", "終了", MessageBoxButtons.OKCancel) = Windows.Forms.DialogResult.OK Then
@@ -1924,7 +1924,7 @@ Public Class HCPEditorMainFrm
         tempNode.SelectedImageIndex = 0
     End Sub
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub HCPEditorMainFrm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         AddHcpNew()
 
         Dim name As FontFamily
