@@ -1234,7 +1234,7 @@ Public Class HCPEditorMainFrm
     Public Function getDrawSize(ByVal node As TreeNode, ByVal ww As Integer, _
                                 ByVal w As Integer, ByVal h As Integer) As Size
         Dim tn As TreeNode
-        Dim thisPosX As Integer
+        Dim lineCnt As Integer
         Dim childSize As Size
         Dim s As String
         Dim tempHcp As HCPObjClass
@@ -1242,7 +1242,7 @@ Public Class HCPEditorMainFrm
         For Each tn In node.Nodes
 
             childSize = Nothing
-            thisPosX = 0
+            lineCnt = 0
 
             tempHcp = CType(tn.Tag, HCPObjClass)
             If tempHcp IsNot Nothing Then
@@ -1256,17 +1256,17 @@ Public Class HCPEditorMainFrm
                         Exit Do
                     End If
                     sr.ReadLine()
-                    thisPosX = thisPosX + 1
+                    lineCnt = lineCnt + 1
                 Loop
 
             Else
-                thisPosX = 1
+                lineCnt = 1
             End If
 
             ww = ww + 1
             ' Each node takes two rows plus one per extra name line. An empty name counts zero
             ' lines and adds one row.
-            h = h + (2 + (thisPosX - 1))
+            h = h + (2 + (lineCnt - 1))
             childSize = getDrawSize(tn, ww, w, h)
 
             w = childSize.Width
@@ -1322,7 +1322,7 @@ Public Class HCPEditorMainFrm
             Dim hdrTxt As String
             Dim ftrTxt As String
             Dim printzoom As Single
-            Dim cmtTxt As Font
+            Dim cmtFont As Font
 
             printzoom = CSng(pageSetup.PrintZoomUpDown.Value)
 
@@ -1390,12 +1390,12 @@ Public Class HCPEditorMainFrm
             ' rowCnt, and so the tile height, equal across the row. isOutOfCmtArea turns on once
             ' printing moves down to the next row.
             If Me.CommentsPrintChk.Checked And Not isOutOfCmtArea Then
-                cmtTxt = New Font(FontFamily.GenericSansSerif, printzoom * (hcpWidth - hcpWidth / 4), FontStyle.Regular, GraphicsUnit.Pixel)
+                cmtFont = New Font(FontFamily.GenericSansSerif, printzoom * (hcpWidth - hcpWidth / 4), FontStyle.Regular, GraphicsUnit.Pixel)
 
                 Dim sz As SizeF
 
                 sz = e.Graphics.MeasureString(Me.CommentsBox.Text, _
-                                                   cmtTxt, _
+                                                   cmtFont, _
                                                    New SizeF(e.MarginBounds.Width, e.MarginBounds.Height))
 
                 tbHeight = sz.Height
@@ -1409,7 +1409,7 @@ Public Class HCPEditorMainFrm
                 ' is drawn only on the page with the top-left tile. With startX 0 and startY 40
                 ' the result is 40 and nothing is drawn.
                 If (startY Or startX) = 0 Then
-                    e.Graphics.DrawString(Me.CommentsBox.Text, cmtTxt, _
+                    e.Graphics.DrawString(Me.CommentsBox.Text, cmtFont, _
                                            New SolidBrush(Color.Black), _
                                            New RectangleF(e.MarginBounds.X, _
                                                          e.MarginBounds.Y + vMargin, _
@@ -1720,7 +1720,6 @@ Public Class HCPEditorMainFrm
             Me.CommentsBox.Text = sb.ToString
             sw.Close()
 
-            Dim objType As Integer
             Dim tempHcpObj As HCPObjClass
             Dim name As System.Text.StringBuilder
             Dim idx2 As Integer
@@ -1742,13 +1741,13 @@ Public Class HCPEditorMainFrm
                         name = New System.Text.StringBuilder(tempHcpObj.Name)
                         swName = New StringWriter(name)
                         swName.WriteLine("")
-                        objType = 2
-                        swName.Write(tempStrs(objType))
+                        strIdx = 2
+                        swName.Write(tempStrs(strIdx))
                         ' Names may contain commas that Split cut apart, so the fields from index
                         ' 2 on are joined back with commas.
-                        Do While objType < tempStrs.Length - 1
-                            objType = objType + 1
-                            swName.Write("," + tempStrs(objType))
+                        Do While strIdx < tempStrs.Length - 1
+                            strIdx = strIdx + 1
+                            swName.Write("," + tempStrs(strIdx))
                         Loop
                         tempHcpObj.Name = name.ToString
                         swName.Close()
