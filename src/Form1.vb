@@ -647,7 +647,7 @@ Public Class Form1
             ' Nothing can go before the root as its sibling, so a Ctrl drop on the root is ignored.
             If (targetNode IsNot Nothing) AndAlso Not GetChildNode(movedNode, targetNode) AndAlso _
                     (targetNode.Parent IsNot Nothing Or (e.KeyState And 8) = 0) Then
-                ' Bit 8 of KeyState is the Ctrl key. With Ctrl the item lands just before the
+                ' KeyState 8 is the Ctrl key. With Ctrl the item lands just before the
                 ' target as its sibling; without it, the item becomes the target's last child.
                 If (e.KeyState And 8) = 8 Then
                     '単純にコピー
@@ -781,7 +781,7 @@ Public Class Form1
         MyBmp = New Bitmap(x, y)
         myg = Graphics.FromImage(MyBmp)
         ' The fill runs from -1 to one pixel past each edge so no unpainted border remains.
-        myg.FillRectangle(New SolidBrush(Color.White), -1, -1, MyBmp.Width + 1, _
+        myg.FillRectangle(brush, -1, -1, MyBmp.Width + 1, _
                           MyBmp.Height + 1)
         y = hcpWidth
         DrawHCPObj(ListTree.Nodes, 5, y, myg, MyBmp)
@@ -1424,8 +1424,7 @@ Public Class Form1
                     ' Each further line of a multi-line name gets its own record with level -1 and
                     ' type 0. OpenHcp appends any negative-level record to the previous item's
                     ' name after a line break.
-                    sw.WriteLine((Int(-1)).ToString & "," & _
-                                  (Int(0)).ToString & "," & sr.ReadLine())
+                    sw.WriteLine("-1,0," & sr.ReadLine())
                 Loop
                 sr.Close()
                 If Not TNode.Nodes Is Nothing Then
@@ -1433,8 +1432,7 @@ Public Class Form1
                 End If
             Else
                 ' Untagged nodes are saved as type 0 with their label.
-                sw.WriteLine(level.ToString & "," & _
-                             (Int(0)).ToString & "," & TNode.Text)
+                sw.WriteLine(level.ToString & ",0," & TNode.Text)
                 If Not TNode.Nodes Is Nothing Then
                     SaveHcp(sw, TNode.Nodes, level + 1)
                 End If

@@ -736,7 +736,7 @@ Public Class HCPEditorMainFrm
                     'ドロップされたデータをドロップされた位置に挿入
                     Dim addedNode As TreeNode
 
-                    ' Bit 8 of KeyState is the Ctrl key. With Ctrl the copy goes before the target
+                    ' KeyState 8 is the Ctrl key. With Ctrl the copy goes before the target
                     ' as a sibling, otherwise it becomes the target's last child.
                     If (e.KeyState And (1 << 3)) = (1 << 3) Then
                         targetNode.Parent.Nodes.Insert(targetNode.Index, selectNode.Clone)
@@ -883,7 +883,7 @@ Public Class HCPEditorMainFrm
         myg = Graphics.FromImage(mygbmp)
 
         ' 背景塗りつぶし
-        myg.FillRectangle(New SolidBrush(Color.White), _
+        myg.FillRectangle(bgBrush, _
                             -1, -1, _
                             mygbmp.Width + 1, mygbmp.Height + 1)
 
@@ -1625,12 +1625,12 @@ Public Class HCPEditorMainFrm
                 ' Type 3 is written as -4, and OpenHcp turns -4 back into 3.
                 If hcp.IsException Then
                     sw.WriteLine(level.ToString + "," + _
-                                    CStr(-Int(hcp.Type + 1)).ToString + _
+                                    CStr(-Int(hcp.Type + 1)) + _
                                     "," + sr.ReadLine)
 
                 Else
                     sw.WriteLine(level.ToString + "," + _
-                                        CStr(Int(hcp.Type)).ToString + _
+                                        CStr(Int(hcp.Type)) + _
                                     "," + sr.ReadLine)
 
                 End If
@@ -1641,8 +1641,7 @@ Public Class HCPEditorMainFrm
                     If sr.Peek = -1 Then
                         Exit Do
                     End If
-                    sw.WriteLine(CStr(Int(-1)).ToString + "," + _
-                                 CStr(Int(0)).ToString + "," + sr.ReadLine)
+                    sw.WriteLine("-1,0," + sr.ReadLine)
                 Loop
                 sr.Close()
 
@@ -1650,7 +1649,7 @@ Public Class HCPEditorMainFrm
                     SaveHcp(sw, tn.Nodes, level + 1)
                 End If
             Else
-                sw.WriteLine(level.ToString + "," + CStr(Int(0)).ToString + "," + tn.Text)
+                sw.WriteLine(level.ToString + ",0," + tn.Text)
                 If tn.Nodes IsNot Nothing Then
                     SaveHcp(sw, tn.Nodes, level + 1)
                 End If

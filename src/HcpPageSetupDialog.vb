@@ -206,7 +206,7 @@ Public Class HcpPageSetupDialog
     End Sub
 
     Private Sub PrinterSettingBtn_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PrinterSettingBtn.Click
-        MessageBox.Show(pageSetting.PrinterSettings.PrinterName.ToString)
+        MessageBox.Show(pageSetting.PrinterSettings.PrinterName)
     End Sub
 
 #End Region

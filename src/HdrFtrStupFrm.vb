@@ -36,19 +36,19 @@ Public Class HdrFtrStupFrm
 
     Private Sub HdrTxt_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HdrTxt.TextChanged
         HdrPrvLbl.Text = _
-            CStr(SetHdrFtrTxtPrv(HdrTxt.Text))
+            SetHdrFtrTxtPrv(HdrTxt.Text)
 
         SetHdrCntAlign()
     End Sub
 
     Private Sub FtrTxt_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FtrTxt.TextChanged
         FtrPrvLbl.Text = _
-        CStr(SetHdrFtrTxtPrv(FtrTxt.Text))
+        SetHdrFtrTxtPrv(FtrTxt.Text)
 
         SetFtrCntAlign()
     End Sub
 
-    Public Function SetHdrFtrTxtPrv(ByVal str As String) As Object
+    Public Function SetHdrFtrTxtPrv(ByVal str As String) As String
         ' The preview uses the path "{FILE}" and page "1", so "%d %f" shows the long date followed
         ' by "{FILE}".
         Return SetHdrFtrTxtPrv(str, "{FILE}", "1")
@@ -61,7 +61,7 @@ Public Class HdrFtrStupFrm
     ''' <param name="path">ファイルパス</param>
     ''' <param name="page">ページ番号</param>
     ''' <returns></returns>
-    Public Function SetHdrFtrTxtPrv(ByVal str As String, ByVal path As String, ByVal page As String) As Object
+    Public Function SetHdrFtrTxtPrv(ByVal str As String, ByVal path As String, ByVal page As String) As String
         Const percent As String = "%"
         Dim mark As Integer = -1
 
@@ -257,7 +257,7 @@ Public Class HdrFtrStupFrm
             HdrAlignRightRdo.Checked = CBool(fs.ReadLine)
 
             PrintFtrChk.Checked = CBool(fs.ReadLine)
-            FtrTxt.Text = CStr(fs.ReadLine)
+            FtrTxt.Text = fs.ReadLine
             FtrAlignLeftRdo.Checked = CBool(fs.ReadLine)
             FtrAlignCenterRdo.Checked = CBool(fs.ReadLine)
             FtrAlignRightRdo.Checked = CBool(fs.ReadLine)
