@@ -777,8 +777,11 @@ Public Class HCPEditorMainFrm
                         oldParentHcp.HasJump = False
                         newParentHcp.HasJump = True
                     ElseIf selhcp.Type = HCPObjClass.HCPType.ExceptionCase Then
-                        CType(selectNodeParent.Tag, HCPObjClass).HasExceptionRequirement = False
-                        CType(addedNode.Tag, HCPObjClass).HasExceptionRequirement = True
+                        parenthcp = CType(addedNode.Tag, HCPObjClass)
+                        parentOrgHcp = CType(selectNodeParent.Tag, HCPObjClass)
+
+                        parentOrgHcp.HasExceptionRequirement = False
+                        parenthcp.HasExceptionRequirement = True
                     End If
                     ' The original goes last, after the copy is in place and the flags have been
                     ' read from its old parent.
