@@ -1508,9 +1508,12 @@ Public Class HCPEditorMainFrm
     Private Sub MenuPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuPrint.Click
         Me.PrintDialog.Document = Me.PrintDoc
         Me.PrintDialog.Document.DocumentName = "HCP Editor Document"
+        ' Mono's print dialog leaves its status controller on the document; put the old one back for the preview.
+        Dim controller As PrintController = Me.PrintDoc.PrintController
         If Me.PrintDialog.ShowDialog = Windows.Forms.DialogResult.OK Then
             Me.PrintDoc.Print()
         End If
+        Me.PrintDoc.PrintController = controller
 
     End Sub
 

@@ -112,12 +112,14 @@ Public Class PrintTests
             Sub()
                 Dim frm = Ui.NewMain()
                 frm.DrawHCP.PerformClick()
-                Dim printed = 0
-                AddHandler frm.PrintDoc.PrintPage, Sub(s, e) printed += 1
+                Ui.Answer(AddressOf Accept)
+                frm.MenuPrint.PerformClick()
+                Dim previewed = 0
+                AddHandler frm.PrintDoc.PrintPage, Sub(s, e) If frm.PrintDoc.PrintController.IsPreview Then previewed += 1
                 Ui.AnswerLater(Sub(f) f.Close())
                 frm.MenuPrintPrev.PerformClick()
-                Assert.Equal(1, printed)
-                Assert.Equal(1, Ui.Shown.Count)
+                Assert.Equal(1, previewed)
+                Assert.Equal(2, Ui.Shown.Count)
             End Sub)
     End Sub
 
