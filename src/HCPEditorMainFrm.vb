@@ -1508,7 +1508,8 @@ Public Class HCPEditorMainFrm
     Private Sub MenuPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuPrint.Click
         Me.PrintDialog.Document = Me.PrintDoc
         Me.PrintDialog.Document.DocumentName = "HCP Editor Document"
-        ' Mono's print dialog leaves its status controller on the document; put the old one back for the preview.
+        ' Mono's print dialog leaves its status controller on the document; put the old one back for
+        ' the preview.
         Dim controller As PrintController = Me.PrintDoc.PrintController
         If Me.PrintDialog.ShowDialog = Windows.Forms.DialogResult.OK Then
             Me.PrintDoc.Print()
